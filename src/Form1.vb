@@ -127,6 +127,9 @@ Public Class Form1
     Dim penload As Pen = New Pen(Color.Black, 3.0)      '　荷重用ペン　
     Dim penzahyou As Pen = New Pen(Color.Red, 1.5)      '　座標軸用ペン　
     Dim pendeform As Pen = New Pen(Color.Black, 1.5)    '　変形後形状用ペン
+    Dim bmp As Bitmap
+    Dim g As Graphics
+    Dim g2 As Graphics
 
 
     '*************************************************************************************************************
