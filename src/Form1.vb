@@ -457,7 +457,7 @@ Public Class Form1
 
         For i = 1 To n3
             If ifix(i) = 1 Then
-                c = tu(i)
+                c = tu0(i)
 
                 For j = 1 To ibh0
                     id = i - j

@@ -43,8 +43,24 @@ Module Gui
     ''' <summary>Reads a model through ファイル > 読み込み(R) with the open dialog's name set to file.</summary>
     Function Load(ByVal form As tr3d.Form1, ByVal file As String) As List(Of String)
         Directory.SetCurrentDirectory(DataDir)
-        form.OpenFileDialog1.FileName = file
+        form.OpenFileDialog1.FileName = Path.Combine(DataDir, file)
         Return Answering(Sub() form.読み込みRToolStripMenuItem.PerformClick())
+    End Function
+
+    ''' <summary>
+    ''' Runs 解析 > 実行(E) with windir set as on Windows, so that output1 opens the report through
+    ''' the WordPad stand-in placed in the data folder. Returns the message boxes' texts.
+    ''' </summary>
+    Function Analyse(ByVal form As tr3d.Form1) As List(Of String)
+        Environment.SetEnvironmentVariable("windir", "C:\WINDOWS")
+        Return Answering(Sub() form.実行EToolStripMenuItem.PerformClick())
+    End Function
+
+    ''' <summary>The fields of the line that stands offset lines below the report line header.</summary>
+    Function ReportRow(ByVal header As String, ByVal offset As Integer) As String()
+        Dim lines = File.ReadAllLines(Path.Combine(DataDir, "kekka"))
+        Dim at = Array.FindIndex(lines, Function(l) l.Contains(header))
+        Return lines(at + offset).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
     ''' <summary>Counts the pixels of the image that are neither white nor transparent.</summary>
