@@ -865,6 +865,10 @@ Public Class Form1
             wx = sx * xxx2 + xoff
             wy = sy * yyy2 + yoff
             g.DrawLine(pen0, sx3, sy3, wx, wy)
+            xxgr0(np + nf + 1) = sx3
+            yygr0(np + nf + 1) = sy3
+            xxgr0(np + nf + 1 + i) = wx
+            yygr0(np + nf + 1 + i) = wy
             If i = 1 Then g.DrawString("x", myfont2, Brushes.Black, wx, wy)
             If i = 2 Then g.DrawString("y", myfont2, Brushes.Black, wx, wy)
             If i = 3 Then g.DrawString("z", myfont2, Brushes.Black, wx, wy)
@@ -1311,6 +1315,10 @@ Public Class Form1
             wx = sx * xxx2 + xoff
             wy = sy * yyy2 + yoff
             g.DrawLine(pendeform, sx3, sy3, wx, wy)
+            xxgrn0(ii1) = sx3
+            yygrn0(ii1) = sy3
+            xxgrn0(jj1) = wx
+            yygrn0(jj1) = wy
 
         Next iel
 

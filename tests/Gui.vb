@@ -63,6 +63,29 @@ Module Gui
         Return lines(at + offset).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
+    ''' <summary>Raises a mouse event of the picture box, as the pointer would.</summary>
+    Sub Mouse(ByVal box As Control, ByVal name As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal delta As Integer = 0)
+        Dim raise = GetType(Control).GetMethod("On" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        raise.Invoke(box, {New MouseEventArgs(MouseButtons.Left, 1, x, y, delta)})
+    End Sub
+
+    ''' <summary>The pixels of the image that have exactly this colour, as x*10000+y.</summary>
+    Function Pixels(ByVal image As Image, ByVal colour As Color) As HashSet(Of Integer)
+        Dim bmp As New Bitmap(image)
+        Pixels = New HashSet(Of Integer)
+        For x = 0 To bmp.Width - 1
+            For y = 0 To bmp.Height - 1
+                If bmp.GetPixel(x, y).ToArgb() = colour.ToArgb() Then Pixels.Add(x * 10000 + y)
+            Next
+        Next
+    End Function
+
+    ''' <summary>The smallest rectangle that holds the pixels.</summary>
+    Function Bounds(ByVal pixels As IEnumerable(Of Integer)) As Rectangle
+        Dim xs = pixels.Select(Function(p) p \ 10000), ys = pixels.Select(Function(p) p Mod 10000)
+        Return Rectangle.FromLTRB(xs.Min(), ys.Min(), xs.Max(), ys.Max())
+    End Function
+
     ''' <summary>Counts the pixels of the image that are neither white nor transparent.</summary>
     Function Inked(ByVal image As Image) As Integer
         Dim bmp As New Bitmap(image)
