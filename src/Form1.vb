@@ -36,7 +36,7 @@ Public Class Form1
     ''' </summary>
     Dim ii(mxnd) As Integer '要素の始点節点
     Dim jj(mxnd) As Integer '要素の終点節点
-    Dim tu0(mxnd3) As Single    '指定変位（表示用）
+    Dim tu0(mxnd3) As Single    '指定変位（maketk が tu を消すので bound はここから読む）
     Dim sigma(mxnd) As Single   '応力
     Dim sigmacolor(mxnd) As Integer  'カラーマップ 
     Dim ee(mxnd) As Single  'ヤング率
@@ -236,7 +236,7 @@ Public Class Form1
                 ifix(3 * el) = w
                 tu(3 * el) = pz
 
-                tu0(3 * el - 2) = tu(3 * el - 2)   ' 表示用
+                tu0(3 * el - 2) = tu(3 * el - 2)   ' bound 用
                 tu0(3 * el - 1) = tu(3 * el - 1)
                 tu0(3 * el) = tu(3 * el)
                 ifixno(cntf) = el
