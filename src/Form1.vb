@@ -184,6 +184,7 @@ Public Class Form1
                 tu(cntf) = 0.0
                 tu0(cntf) = 0.0
                 tf(cntf) = 0.0
+                tf0(cntf) = 0.0
                 ifix(cntf) = 0
                 ifixno(cntf) = 0
                 xx(cntf) = 0.0

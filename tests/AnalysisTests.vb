@@ -8,6 +8,7 @@ Imports System.Text.RegularExpressions
 Public Class AnalysisTests
     Const Displacements = " 節点            u             v             w"
     Const Forces = " 要素番号      伸    び     軸   力      応    力"
+    Const Loads = "節点番号     x荷重"
 
     <Fact>
     Sub AnalysisMatchesHandSolution()
@@ -55,6 +56,18 @@ Public Class AnalysisTests
             Assert.Equal("1.0000e-05", ReportRow(Displacements, 2)(1))
             Assert.Equal("1.0000e+03", ReportRow(Forces, 1)(2))
             Assert.Equal("1.0000e+03", ReportRow(Forces, 2)(2))
+        End Using
+    End Sub
+
+    ''' <summary>A second model read into the same window: truss2.da loads node 3, tripod.da only node 4.</summary>
+    <Fact>
+    Sub LoadTableListsOnlyTheModelReadLast()
+        Using f = StartForm()
+            Load(f, "truss2.da")
+            Load(f, "tripod.da")
+            Analyse(f)
+            Assert.Equal({"4", "0.0000e+0", "0.0000e+0", "-1.0000e+3"}, ReportRow(Loads, 1))
+            Assert.Empty(ReportRow(Loads, 2))
         End Using
     End Sub
 End Class
