@@ -174,98 +174,103 @@ Public Class Form1
 
             'オープンするファイル名
             FileOpen(1, fname, OpenMode.Input)
-            Input(1, np)   '  総節点数　
-            Input(1, ne)   '  要素数 　　
-            Input(1, nb)   '  拘束節点数　　
-            Input(1, nf)   '  荷重数　　   
-            n3 = 3 * np     '  自由度
-            For cntf = 1 To n3      '  変位・荷重初期化
-                ifix(cntf) = 0
-                tu(cntf) = 0.0
-                tu0(cntf) = 0.0
-                tf(cntf) = 0.0
-                tf0(cntf) = 0.0
-                ifix(cntf) = 0
-                ifixno(cntf) = 0
-                xx(cntf) = 0.0
-                yy(cntf) = 0.0
-            Next cntf
+            Try
+                Input(1, np)   '  総節点数　
+                Input(1, ne)   '  要素数 　　
+                Input(1, nb)   '  拘束節点数　　
+                Input(1, nf)   '  荷重数　　   
+                n3 = 3 * np     '  自由度
+                For cntf = 1 To n3      '  変位・荷重初期化
+                    ifix(cntf) = 0
+                    tu(cntf) = 0.0
+                    tu0(cntf) = 0.0
+                    tf(cntf) = 0.0
+                    tf0(cntf) = 0.0
+                    ifix(cntf) = 0
+                Next cntf
+                For cntf = 1 To np      '  節点ごとの初期化
+                    ifixno(cntf) = 0
+                    xx(cntf) = 0.0
+                    yy(cntf) = 0.0
+                Next cntf
 
-            For cntf = 1 To np   '  節点データ取り込み        
-                Input(1, no)
-                Input(1, px)
-                Input(1, py)
-                Input(1, pz)
-                If no <> cntf Then
-                    MessageBox.Show("節点データエラー  節点No= " & no)
-                    Stop
+                For cntf = 1 To np   '  節点データ取り込み        
+                    Input(1, no)
+                    Input(1, px)
+                    Input(1, py)
+                    Input(1, pz)
+                    If no <> cntf Then
+                        MessageBox.Show("節点データエラー  節点No= " & no)
+                        Stop
 
-                End If
-                xx(no) = px
-                yy(no) = py
-                zz(no) = pz
-            Next cntf
+                    End If
+                    xx(no) = px
+                    yy(no) = py
+                    zz(no) = pz
+                Next cntf
 
-            For cntf = 1 To ne   '   要素データ取り込み       
-                Input(1, no)
-                Input(1, ii(cntf))
-                Input(1, jj(cntf))
-                Input(1, ee(cntf))
-                Input(1, aa(cntf))
-                If no <> cntf Then
-                    MessageBox.Show("要素データエラー  要素No= " & no)
-                    Stop
+                For cntf = 1 To ne   '   要素データ取り込み       
+                    Input(1, no)
+                    Input(1, ii(cntf))
+                    Input(1, jj(cntf))
+                    Input(1, ee(cntf))
+                    Input(1, aa(cntf))
+                    If no <> cntf Then
+                        MessageBox.Show("要素データエラー  要素No= " & no)
+                        Stop
 
-                End If
-            Next cntf
+                    End If
+                Next cntf
 
-            For cntf = 1 To nb   '   拘束データと取り込み      
-                Input(1, el)
-                Input(1, u)
-                Input(1, px)
-                Input(1, v)
-                Input(1, py)
-                Input(1, w)
-                Input(1, pz)
+                For cntf = 1 To nb   '   拘束データと取り込み      
+                    Input(1, el)
+                    Input(1, u)
+                    Input(1, px)
+                    Input(1, v)
+                    Input(1, py)
+                    Input(1, w)
+                    Input(1, pz)
 
-                ' A flag of 1 makes that DOF prescribed (see bound). A node listed twice keeps the
-                ' values from its later record.
-                ifix(3 * el - 2) = u
-                tu(3 * el - 2) = px
-                ifix(3 * el - 1) = v
-                tu(3 * el - 1) = py
-                ifix(3 * el) = w
-                tu(3 * el) = pz
+                    ' A flag of 1 makes that DOF prescribed (see bound). A node listed twice keeps the
+                    ' values from its later record.
+                    ifix(3 * el - 2) = u
+                    tu(3 * el - 2) = px
+                    ifix(3 * el - 1) = v
+                    tu(3 * el - 1) = py
+                    ifix(3 * el) = w
+                    tu(3 * el) = pz
 
-                tu0(3 * el - 2) = tu(3 * el - 2)   ' bound 用
-                tu0(3 * el - 1) = tu(3 * el - 1)
-                tu0(3 * el) = tu(3 * el)
-                ifixno(cntf) = el
+                    tu0(3 * el - 2) = tu(3 * el - 2)   ' bound 用
+                    tu0(3 * el - 1) = tu(3 * el - 1)
+                    tu0(3 * el) = tu(3 * el)
+                    ifixno(cntf) = el
 
-            Next cntf
+                Next cntf
 
-            For cntf = 1 To nf     '  荷重データ取り込み      
-                Input(1, el)
-                Input(1, fx)
-                Input(1, fy)
-                Input(1, fz)
+                For cntf = 1 To nf     '  荷重データ取り込み      
+                    Input(1, el)
+                    Input(1, fx)
+                    Input(1, fy)
+                    Input(1, fz)
 
-                ' tf is later changed by self-weight and bound, so tf0 keeps the file loads for
-                ' the report and the arrows.
-                tf(3 * el - 2) = fx
-                tf0(3 * el - 2) = fx    '  表示用
-                tf(3 * el - 1) = fy
-                tf0(3 * el - 1) = fy
-                tf(3 * el) = fz
-                tf0(3 * el) = fz
-                ' fxyzno and ifixno record, in file order, which nodes carry loads and supports,
-                ' for drawing.
-                fxyzno(cntf) = el
+                    ' tf is later changed by self-weight and bound, so tf0 keeps the file loads for
+                    ' the report and the arrows.
+                    tf(3 * el - 2) = fx
+                    tf0(3 * el - 2) = fx    '  表示用
+                    tf(3 * el - 1) = fy
+                    tf0(3 * el - 1) = fy
+                    tf(3 * el) = fz
+                    tf0(3 * el) = fz
+                    ' fxyzno and ifixno record, in file order, which nodes carry loads and supports,
+                    ' for drawing.
+                    fxyzno(cntf) = el
 
-            Next cntf
-            'ファイル名読み込み
-            Input(1, name0)
-            FileClose(1)
+                Next cntf
+                'ファイル名読み込み
+                Input(1, name0)
+            Finally
+                FileClose(1)
+            End Try
             'モデルの重心計算
             Dim x0 As Single
             Dim y0 As Single
@@ -319,6 +324,7 @@ Public Class Form1
             ToolStripButton3.Enabled = True
             ToolStripButton6.Enabled = False
             ToolStripButton7.Enabled = False
+            編集EToolStripMenuItem.Enabled = False     '　表示は新しいモデルの解析後に
 
         End If
 
@@ -727,7 +733,7 @@ Public Class Form1
         Dim fx1, fx2, fy1, fy2
         Dim gx1, gx2, gy1, gy2
         Dim angle As Single
-        Dim lx(mxnd) As Single, ly(mxnd) As Single
+        Dim lx(mxnd3) As Single, ly(mxnd) As Single
         Dim i As Integer, cntf As Integer, iel As Integer
         '*****************************************************************************
         six = 1.0E+20
@@ -1136,9 +1142,13 @@ Public Class Form1
         Dim cnocol As Integer
         Dim cnocol2 As Integer
         ' When every member has the same stress the class width is zero. Drawing stops here with
-        ' the picture cleared and sigmacolor not updated.
+        ' the picture cleared; every member takes the top class, as values at sigmamax do below,
+        ' so that later redraws have a pen for it.
         If deltasigma = 0.0 Then
             MessageBox.Show("Stress Difference delta sigma =0 !!")
+            For cntf = 1 To ne
+                sigmacolor(cntf) = cntno
+            Next cntf
             Return
         End If
 
@@ -1791,6 +1801,8 @@ Public Class Form1
         ' view.
         If moveflag Then
             If e.Button = Windows.Forms.MouseButtons.Left Then
+                g.Dispose()     '  前回の描画を解放
+                PictureBox1.Image.Dispose()
                 bmp = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                 PictureBox1.Image = bmp
 
@@ -1870,6 +1882,7 @@ Public Class Form1
                     g.DrawLine(pen5, fx1, fy1, fx2, fy2)
                     g.DrawLine(pen5, fx2, fy2, x1, y1)
                 Next i
+                pen5.Dispose()
 
                 For i = (ne + 1) To (ne + nf)
                     x1 = xxgr0(ii(i)) + deltax
@@ -1927,6 +1940,8 @@ Public Class Form1
         If rotateflag Then
             If e.Button = Windows.Forms.MouseButtons.Left Then '    ボタンのチェック
                 If drawflag = False Then Return
+                g.Dispose()     '  前回の描画を解放
+                PictureBox1.Image.Dispose()
                 bmp = New Bitmap(PictureBox1.Width, PictureBox1.Height)
                 PictureBox1.Image = bmp
 
@@ -2087,6 +2102,7 @@ Public Class Form1
                     g.DrawLine(pen3, fx1, fy1, fx2, fy2)
                     g.DrawLine(pen3, fx2, fy2, x1, y1)
                 Next i
+                pen3.Dispose()
 
                 If nodeflag Then
 

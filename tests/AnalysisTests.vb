@@ -46,7 +46,7 @@ Public Class AnalysisTests
     ''' <summary>
     ''' bar3.da: two equal bars in line, node 1 fixed, node 3 pulled to ux = 2e-5 as a prescribed
     ''' support displacement. Node 2 takes half of it and both bars carry EA/L*1e-5 = 1000, so the
-    ''' stress classes have no width.
+    ''' stress classes have no width; a redraw shows both bars in the top class.
     ''' </summary>
     <Fact>
     Sub PrescribedDisplacementWithEqualStresses()
@@ -56,6 +56,8 @@ Public Class AnalysisTests
             Assert.Equal("1.0000e-05", ReportRow(Displacements, 2)(1))
             Assert.Equal("1.0000e+03", ReportRow(Forces, 1)(2))
             Assert.Equal("1.0000e+03", ReportRow(Forces, 2)(2))
+            f.節点番号表示NToolStripMenuItem.PerformClick()
+            Assert.NotEmpty(Pixels(f.PictureBox1.Image, Color.FromArgb(255, 51, 0)))
         End Using
     End Sub
 

@@ -25,6 +25,31 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A chain of 340 nodes along x, node 340 pulled: more than mxnd/3 nodes, and a load on a node
+    ''' whose x DOF is above 1000.
+    ''' </summary>
+    <Fact>
+    Sub ReadingModelWithMoreThan333Nodes()
+        Dim lines As New List(Of String) From {"340 339 340 1"}
+        For i = 1 To 340
+            lines.Add(i & " " & (i - 1) & " 0 0")
+        Next
+        For i = 1 To 339
+            lines.Add(i & " " & i & " " & (i + 1) & " 2.0e11 0.001")
+        Next
+        For i = 1 To 340
+            lines.Add(i & If(i = 1, " 1 0", " 0 0") & " 1 0 1 0")
+        Next
+        lines.AddRange({"340 1000 0 0", "Chain"})
+        File.WriteAllLines(Path.Combine(DataDir, "chain.da"), lines)
+        Using f = StartForm()
+            Assert.Empty(Load(f, "chain.da"))
+            Assert.True(f.解析AToolStripMenuItem.Enabled)
+            Assert.True(Inked(f.PictureBox1.Image) > 500)
+        End Using
+    End Sub
+
     <Fact>
     Sub NodeOutOfOrderShowsNodeDataError()
         Using f = StartForm()

@@ -21,6 +21,8 @@ Public Class ViewTests
             Dim both = ink(f.ToolStripMenuItem1)
             Assert.True(nodes > none AndAlso elements > none)
             Assert.True(both > nodes AndAlso both > elements)
+            Load(f, "tripod.da")
+            Assert.False(f.編集EToolStripMenuItem.Enabled)
         End Using
     End Sub
 
