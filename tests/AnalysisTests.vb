@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Job 3 on truss2.da: node 3 at (4,0,3) held by a 5 m diagonal to node 1 and a 3 m vertical to
+''' The analysis of truss2.da: node 3 at (4,0,3) held by a 5 m diagonal to node 1 and a 3 m vertical to
 ''' node 2, EA = 2e8, fx = 1000 at node 3. By hand: N1 = 1000/0.8 = 1250, N2 = -0.6*N1 = -750,
 ''' w3 = N2*3/EA = -1.125e-5, u3 = (5*N1*5/EA - 3*w3)/4 = 4.75e-5.
 ''' </summary>

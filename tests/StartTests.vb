@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 2 and 9: start, read a model, version.</summary>
+''' <summary>Start, reading a model, and the version window.</summary>
 Public Class StartTests
 
     <Fact>

@@ -1,4 +1,6 @@
-''' <summary>Jobs 4 to 8 on the analysed two-bar truss (truss2.da).</summary>
+''' <summary>
+''' Numbers, copy, save, move and zoom, and rotate on the analysed two-bar truss (truss2.da).
+''' </summary>
 Public Class ViewTests
     ReadOnly Red As Color = Color.FromArgb(255, 51, 0)   ' the top stress class, member 1
 
