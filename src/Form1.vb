@@ -12,7 +12,7 @@ Public Class Form1
     ''' Ceiling for ibh, checked in band. With ibh = 3*(gap+1), the node-number gap inside one
     ''' element can be at most 110 (3*111 = 333).
     ''' </summary>
-    Const ibhmx As Double = 333.3333333333333#    'バンドの幅最大値
+    Const ibhmx As Double = mxnd / 3    'バンドの幅最大値
     Dim xx(mxnd) As Single  'x座標
     Dim yy(mxnd) As Single  'y座標
     Dim zz(mxnd) As Single  'z座標
@@ -546,7 +546,7 @@ Public Class Form1
     ''' </summary>
     Sub output1()
         Dim fx As Single
-        Dim ibreak As Boolean
+        Dim hidemaruexists As Boolean
         Dim outfile As String = "kekka"
         Dim i As Integer, j As Integer, iel As Integer
         'データファイル作成
@@ -682,28 +682,28 @@ Public Class Form1
         FileClose(1)
         '  ーーー  ファイル表示  ーーーー
         Dim str1 As String
-        Dim fname1 As String
+        Dim drive As String
 
         ' If an editor executable exists at this fixed path, it opens the report. Otherwise
         ' WordPad on the Windows drive is used, with a different accessories folder when OS is
         ' Windows_NT.
-        ibreak = My.Computer.FileSystem.FileExists("c:\Program files\hidemaru\hidemaru.exe")
-        Dim i1 As String
+        hidemaruexists = My.Computer.FileSystem.FileExists("c:\Program files\hidemaru\hidemaru.exe")
+        Dim i1 As Integer
         str1 = Environ("windir")
         i1 = InStr(str1, "\")
-        ' fname1 is the part of windir before its first backslash, i.e. the drive such as "C:".
-        fname1 = Mid(str1, 1, i1 - 1)
+        ' The part of windir before its first backslash, such as "C:".
+        drive = Mid(str1, 1, i1 - 1)
         Dim strcom1 As String
         strcom1 = "c:\Program files\hidemaru\hidemaru "
         Dim strcom2 As String
         If (Environ("OS") = "Windows_NT") Then
-            strcom2 = fname1 & "\Program files\Windows NT\accessories\wordpad "
+            strcom2 = drive & "\Program files\Windows NT\accessories\wordpad "
         Else
-            strcom2 = fname1 & "\program files\accessories\wordpad "
+            strcom2 = drive & "\program files\accessories\wordpad "
         End If
 
         Dim i4 As Integer
-        If ibreak Then
+        If hidemaruexists Then
             ' Style 1 opens the editor in a normal focused window; Shell returns without waiting
             ' for it.
             i4 = Shell(strcom1 & outfile, 1)
