@@ -398,14 +398,14 @@ Public Class Form1
             If CheckBox1.Checked Then
                 Dim rho As Single
                 rho = Val(TextBox1.Text)
-                Dim wzzz As Single
+                Dim weight As Single
                 ' Self-weight W = rho*A*L*g, half to each end node as a -z load. Example: rho
                 ' 7860, A 0.001, L 2, g 9.8 give W 154.06 and -77.03 at each node. Val reads a
                 ' non-numeric field as 0. tf0 is not changed, so the report's load table lists
                 ' only the loads from the file.
-                wzzz = rho * aa(iel) * el * Val(ComboBox1.Text)
-                tf(3 * i) = tf(3 * i) - wzzz / 2.0
-                tf(3 * j) = tf(3 * j) - wzzz / 2.0
+                weight = rho * aa(iel) * el * Val(ComboBox1.Text)
+                tf(3 * i) = tf(3 * i) - weight / 2.0
+                tf(3 * j) = tf(3 * j) - weight / 2.0
 
             End If
         Next iel
