@@ -456,8 +456,8 @@ Public Class Form1
         ' returns tu(i) = c and the matrix stays symmetric. Entries above the diagonal live in
         ' rows i-j at tk(i-j, j+1); those below are read from row i at tk(i, j+1) by symmetry.
         ' Must run after maketk and before bandmatrix.
-        Dim ntot As Integer, ibh0 As Integer
-        Dim i As Integer, j As Integer, kd As Integer, id As Integer
+        Dim ibh0 As Integer
+        Dim i As Integer, j As Integer, id As Integer
         Dim c As Single
 
         ibh0 = ibh - 1
@@ -631,7 +631,7 @@ Public Class Form1
         stressmaxabs = 0.0
 
         ' ********************************************************************
-        Dim dxx As Single, dyy As Single, dzz As Single, dl As Single, ak As Single
+        Dim dxx As Single, dyy As Single, dzz As Single, ak As Single
         Dim lxx As Single, lyy As Single, lzz As Single, xl As Single
         Dim sig As Single
 
@@ -1040,8 +1040,6 @@ Public Class Form1
                 g.DrawString(Str(cntf), myfont2, Brushes.Black, xxx1, yyy1)
             Next cntf
         End If
-        Dim reg As Single
-        reg = 0.009 * PictureBox1.Width
         If elmflag Then
             For cntf = 1 To ne
 
@@ -1140,7 +1138,6 @@ Public Class Form1
 
         deltasigma = (sigmamax - sigmamin) / cntno
         Dim cnocol As Integer
-        Dim cnocol2 As Integer
         ' When every member has the same stress the class width is zero. Drawing stops here with
         ' the picture cleared; every member takes the top class, as values at sigmamax do below,
         ' so that later redraws have a pen for it.
@@ -1159,7 +1156,6 @@ Public Class Form1
             ' 10, deltasigma 1 gives 10 -> 21 -> 20, -10 -> 1 and 0.5 -> 11.
             cnocol = Int((sigma(cntf) - sigmamin) / deltasigma) + 1
 
-            cnocol2 = cnocol
             If cnocol = cntno + 1 Then cnocol = cntno
 
             sigmacolor(cntf) = cnocol
@@ -1215,9 +1211,8 @@ Public Class Form1
 
         '軸方向記号の描画
         For i = 1 To 3
-            m = i
-            xmn(m) = -sth * (ptx(m) - tmx) + cth * (pty(m) - tmy)
-            ymn(m) = -sfi * cth * (ptx(m) - tmx) - sfi * sth * (pty(m) - tmy) + cfi * (ptz(m) - tmz)
+            xmn(i) = -sth * (ptx(i) - tmx) + cth * (pty(i) - tmy)
+            ymn(i) = -sfi * cth * (ptx(i) - tmx) - sfi * sth * (pty(i) - tmy) + cfi * (ptz(i) - tmz)
         Next i
 
         For i = 1 To 3
@@ -1251,8 +1246,6 @@ Public Class Form1
                 g.DrawString(Str(i), myfont2, Brushes.Black, xxx1, yyy1)
             Next i
         End If
-        Dim ra As Single
-        ra = 0.009 * PictureBox1.Width
         If elmflag Then
             For i = 1 To ne
 
@@ -1728,8 +1721,6 @@ Public Class Form1
             End If
 
 
-            Dim reg As Single
-            reg = 0.009 * PictureBox1.Width
             If elmflag Then
                 For i = 1 To ne
                     x1 = xxgr1(ii(i))
@@ -1794,7 +1785,6 @@ Public Class Form1
         Dim fx1 As Single, fy1 As Single, fx2 As Single, fy2 As Single
         Dim xp20 As Single, yp20 As Single, xp30 As Single, yp30 As Single
         Dim PX20 As Single, PY20 As Single, PX30 As Single, PY30 As Single
-        Dim vecmain As Single
 
         ' Pan: redraws everything offset by the drag vector from xxgr0/xxgrn0 and stores the
         ' result in xxgr1/xxgrn1. MouseUp copies these back so the next drag starts from the moved
@@ -1919,9 +1909,6 @@ Public Class Form1
                     Next i
                 End If
                 '        箇所指定
-                Dim reg As Single
-
-                reg = 0.009 * PictureBox1.Width
                 If elmflag Then
                     For i = 1 To ne
                         x1 = xxgr1(ii(i))
@@ -2113,7 +2100,6 @@ Public Class Form1
                     Next i
                 End If
 
-                vecmain = 0.009 * PictureBox1.Width
                 If elmflag Then
                     For i = 1 To ne
                         x1 = xxgr1(ii(i))
@@ -2285,9 +2271,6 @@ Public Class Form1
             Next i
         End If
 
-        Dim reg As Single
-
-        reg = 0.009 * PictureBox1.Width
         If elmflag Then
             For i = 1 To ne
                 x1 = xxgr0(ii(i))
