@@ -161,7 +161,7 @@ Public Class Form1
     ''' is shown and Stop suspends execution. Cancelling the dialog changes nothing.
     ''' </summary>
     Public Sub inputdata()
-        Dim el As Integer '要素番号
+        Dim node As Integer '拘束・荷重の節点番号
         Dim fx As Single, fy As Single, fz As Single '荷重
         Dim no As Integer '節点番号 
         Dim px As Single, py As Single, pz As Single, u As Single, v As Single, w As Single
@@ -223,7 +223,7 @@ Public Class Form1
                 Next cntf
 
                 For cntf = 1 To nb   '   拘束データと取り込み      
-                    Input(1, el)
+                    Input(1, node)
                     Input(1, u)
                     Input(1, px)
                     Input(1, v)
@@ -233,37 +233,37 @@ Public Class Form1
 
                     ' A flag of 1 makes that DOF prescribed (see bound). A node listed twice keeps the
                     ' values from its later record.
-                    ifix(3 * el - 2) = u
-                    tu(3 * el - 2) = px
-                    ifix(3 * el - 1) = v
-                    tu(3 * el - 1) = py
-                    ifix(3 * el) = w
-                    tu(3 * el) = pz
+                    ifix(3 * node - 2) = u
+                    tu(3 * node - 2) = px
+                    ifix(3 * node - 1) = v
+                    tu(3 * node - 1) = py
+                    ifix(3 * node) = w
+                    tu(3 * node) = pz
 
-                    tu0(3 * el - 2) = tu(3 * el - 2)   ' bound 用
-                    tu0(3 * el - 1) = tu(3 * el - 1)
-                    tu0(3 * el) = tu(3 * el)
-                    ifixno(cntf) = el
+                    tu0(3 * node - 2) = tu(3 * node - 2)   ' bound 用
+                    tu0(3 * node - 1) = tu(3 * node - 1)
+                    tu0(3 * node) = tu(3 * node)
+                    ifixno(cntf) = node
 
                 Next cntf
 
                 For cntf = 1 To nf     '  荷重データ取り込み      
-                    Input(1, el)
+                    Input(1, node)
                     Input(1, fx)
                     Input(1, fy)
                     Input(1, fz)
 
                     ' tf is later changed by self-weight and bound, so tf0 keeps the file loads for
                     ' the report and the arrows.
-                    tf(3 * el - 2) = fx
-                    tf0(3 * el - 2) = fx    '  表示用
-                    tf(3 * el - 1) = fy
-                    tf0(3 * el - 1) = fy
-                    tf(3 * el) = fz
-                    tf0(3 * el) = fz
+                    tf(3 * node - 2) = fx
+                    tf0(3 * node - 2) = fx    '  表示用
+                    tf(3 * node - 1) = fy
+                    tf0(3 * node - 1) = fy
+                    tf(3 * node) = fz
+                    tf0(3 * node) = fz
                     ' fxyzno and ifixno record, in file order, which nodes carry loads and supports,
                     ' for drawing.
-                    fxyzno(cntf) = el
+                    fxyzno(cntf) = node
 
                 Next cntf
                 'ファイル名読み込み
@@ -734,7 +734,7 @@ Public Class Form1
         Dim gx1, gx2, gy1, gy2
         Dim angle As Single
         Dim lx(mxnd3) As Single, ly(mxnd) As Single
-        Dim i As Integer, cntf As Integer, iel As Integer
+        Dim i As Integer, cntf As Integer, node As Integer
         '*****************************************************************************
         six = 1.0E+20
         siy = 1.0E+20
@@ -886,23 +886,23 @@ Public Class Form1
         Dim xload As Single, yload As Single, zload As Single
         forceemax = 0.0
         For cntf = 1 To nf
-            iel = fxyzno(cntf)
-            xload = tf0(3 * iel - 2)
-            yload = tf0(3 * iel - 1)
-            zload = tf0(3 * iel)
+            node = fxyzno(cntf)
+            xload = tf0(3 * node - 2)
+            yload = tf0(3 * node - 1)
+            zload = tf0(3 * node)
             If Math.Abs(xload) > forceemax Then forceemax = Math.Abs(xload)
             If Math.Abs(yload) > forceemax Then forceemax = Math.Abs(yload)
             If Math.Abs(zload) > forceemax Then forceemax = Math.Abs(zload)
         Next cntf
         '              荷重の大きさ
         For cntf = 1 To nf
-            iel = fxyzno(cntf)
+            node = fxyzno(cntf)
             ' Each component is divided by the largest load component magnitude, so the largest
             ' single component spans 0.15*dxy. If every load component is zero, forceemax stays 0
             ' and the ratios are not finite.
-            lx(3 * iel - 2) = tf0(3 * iel - 2) / forceemax
-            lx(3 * iel - 1) = tf0(3 * iel - 1) / forceemax
-            lx(3 * iel) = tf0(3 * iel) / forceemax
+            lx(3 * node - 2) = tf0(3 * node - 2) / forceemax
+            lx(3 * node - 1) = tf0(3 * node - 1) / forceemax
+            lx(3 * node) = tf0(3 * node) / forceemax
         Next cntf
 
         '                   荷重の方向による描画
@@ -916,27 +916,27 @@ Public Class Form1
         ReDim vectornf0(3, nf)
         deltaxyz = 0.15 * dxy
         For cntf = 1 To nf
-            iel = fxyzno(cntf)
+            node = fxyzno(cntf)
             ' Load arrows become pseudo-elements ne+1..ne+nf, from the loaded node to pseudo-node
             ' np+cntf. That node holds the arrow tip in model coordinates, so the rotate handler
             ' can reproject arrows like members.
             mf = np + cntf
-            ii(ne + cntf) = iel
+            ii(ne + cntf) = node
             jj(ne + cntf) = mf
-            vectornf0(1, cntf) = xx(iel)
-            vectornf0(2, cntf) = yy(iel)
-            vectornf0(3, cntf) = zz(iel)
-            vectornf(1, cntf) = xx(iel) + deltaxyz * lx(3 * iel - 2)
-            vectornf(2, cntf) = yy(iel) + deltaxyz * lx(3 * iel - 1)
-            vectornf(3, cntf) = zz(iel) + deltaxyz * lx(3 * iel)
+            vectornf0(1, cntf) = xx(node)
+            vectornf0(2, cntf) = yy(node)
+            vectornf0(3, cntf) = zz(node)
+            vectornf(1, cntf) = xx(node) + deltaxyz * lx(3 * node - 2)
+            vectornf(2, cntf) = yy(node) + deltaxyz * lx(3 * node - 1)
+            vectornf(3, cntf) = zz(node) + deltaxyz * lx(3 * node)
             xx(mf) = vectornf(1, cntf)
             yy(mf) = vectornf(2, cntf)
             zz(mf) = vectornf(3, cntf)
             yp(mf) = -sth * (vectornf(1, cntf) - tmx) + cth * (vectornf(2, cntf) - tmy)
             zp(mf) = -sfi * cth * (vectornf(1, cntf) - tmx) - sfi * sth * (vectornf(2, cntf) - tmy) + cfi * (vectornf(3, cntf) - tmz)
 
-            x1 = yp(iel)
-            y1 = zp(iel)
+            x1 = yp(node)
+            y1 = zp(node)
             x3 = yp(mf)
             y3 = zp(mf)
             sx3 = sx * x1 + xoff
@@ -945,10 +945,10 @@ Public Class Form1
             wy = sy * y3 + yoff
 
 
-            xxgr00(iel) = sx3
-            yygr00(iel) = sy3
-            xxgr0(iel) = sx3
-            yygr0(iel) = sy3
+            xxgr00(node) = sx3
+            yygr00(node) = sy3
+            xxgr0(node) = sx3
+            yygr0(node) = sy3
             xxgr00(mf) = wx
             yygr00(mf) = wy
             xxgr0(mf) = wx
@@ -1001,10 +1001,10 @@ Public Class Form1
 
         deltaxym = 0.025 * dxy
         For cntf = 1 To nb
-            iel = ifixno(cntf)
+            node = ifixno(cntf)
 
-            sx3 = yp(iel)
-            sy3 = zp(iel)
+            sx3 = yp(node)
+            sy3 = zp(node)
 
             ' Support symbol: a triangle with its apex at the node and its base below, sides 20
             ' degrees (pi/9) off vertical and 0.025*dxy long. Lower zp is lower on screen because
